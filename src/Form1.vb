@@ -80,6 +80,8 @@ Public Class Form1
             '自動更新ON（NICT時刻を取得する）
         Else
             If dTNextTime < Now() Then
+                '取得に失敗しても毎回接続しないよう、1分後を次の更新時刻にしておく（成功すればSetNextTimeで翌日になる）
+                dTNextTime = Now.AddMinutes(1)
                 Call GetLagTime()
 
             End If
@@ -122,8 +124,8 @@ Public Class Form1
                     aResults = sr.ReadToEnd()
                     aLines = Split(aResults, vbLf)
 
-                    'ズレ秒数を求める
-                    NLagTime = (aLines(3) + 9 * 60 * 60) Mod (24 * 60 * 60) - Now.TimeOfDay.TotalSeconds
+                    'ズレ秒数を求める（日付をまたいでも±12時間に収める）
+                    NLagTime = (aLines(3) + 9 * 60 * 60 + 12 * 60 * 60 - Now.TimeOfDay.TotalSeconds) Mod (24 * 60 * 60) - 12 * 60 * 60
 
                     'ストリームを閉じる
                     sr.Close()
@@ -141,10 +143,13 @@ Public Class Form1
                 End If
 
             Catch ex As WebException
+                LLagTime.Text = "時刻の取得に失敗しました。"
                 If ex.Status = WebExceptionStatus.ProtocolError Then
                     Dim errRes As HttpWebResponse = CType(ex.Response, HttpWebResponse)
-                    Debug.Print(CStr(errRes.StatusCode))
-                    LLagTime.Text = "時刻の取得に失敗しました。"
+                    If errRes IsNot Nothing Then
+                        Debug.Print(CStr(errRes.StatusCode))
+                        errRes.Close()
+                    End If
 
                     'クエリが失敗していたら、次のタグを取得する（何もしないでいい）
 

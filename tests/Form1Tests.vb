@@ -49,6 +49,14 @@ Public Class Form1Tests
         Return Ctl(Of Label)("LLagTime").Text
     End Function
 
+    ' Points CBURLList's items at another path of the stand-in (one that it answers 404, say).
+    Private Sub ReplaceInUrls(oldPath As String, newPath As String)
+        Dim urls As ComboBox.ObjectCollection = Ctl(Of ComboBox)("CBURLList").Items
+        For i As Integer = 0 To urls.Count - 1
+            urls(i) = urls(i).Replace(oldPath, newPath)
+        Next
+    End Sub
+
     <Theory>
     <InlineData(30, " 秒遅れています。")>
     <InlineData(-30, " 秒進んでいます。")>
@@ -61,6 +69,15 @@ Public Class Form1Tests
         Assert.False(Ctl(Of Button)("BGetLagTime").Enabled)
     End Sub
 
+    ' The stand-in 1 s past the midnight nearer to the PC clock's time of day.
+    <Fact>
+    Public Sub ALagAcrossMidnightIsNotADayOff()
+        Dim pcSeconds As Double = Now.TimeOfDay.TotalSeconds
+        Dim offsetSeconds As Double = If(pcSeconds < 12 * 60 * 60, -pcSeconds - 1, 24 * 60 * 60 - pcSeconds + 1)
+        Open(offsetSeconds)
+        Assert.InRange(Val(FetchByHand()), Math.Abs(offsetSeconds) - 1, Math.Abs(offsetSeconds) + 1)
+    End Sub
+
     <Fact>
     Public Sub AutomaticUpdateFetchesOnATick()
         Open(30)
@@ -68,13 +85,24 @@ Public Class Form1Tests
         Assert.True(WaitFor(Function() Ctl(Of Label)("LLagTime").Text.EndsWith(" 秒遅れています。")))
     End Sub
 
+    ' After a failed automatic fetch the next ticks don't fetch again at once, even from a server
+    ' that answers again.
+    <Fact>
+    Public Sub AFailedAutomaticFetchIsNotRepeatedOnEveryTick()
+        Open(30)
+        ReplaceInUrls("/cgi-bin/ntp", "/cgi-bin/none")
+        Ctl(Of CheckBox)("CBAutoCheck").Checked = True
+        Assert.True(WaitFor(Function() Ctl(Of Label)("LLagTime").Text = "時刻の取得に失敗しました。"))
+        ReplaceInUrls("/cgi-bin/none", "/cgi-bin/ntp")
+        Dim oneSecondOn As DateTime = Now.AddSeconds(1)
+        WaitFor(Function() Now > oneSecondOn)
+        Assert.Equal("時刻の取得に失敗しました。", Ctl(Of Label)("LLagTime").Text)
+    End Sub
+
     <Fact>
     Public Sub AnErrorStatusForEveryUrlShowsTheFailure()
         Open(0)
-        Dim urls As ComboBox.ObjectCollection = Ctl(Of ComboBox)("CBURLList").Items
-        For i As Integer = 0 To urls.Count - 1
-            urls(i) = urls(i).Replace("/cgi-bin/ntp", "/cgi-bin/none")
-        Next
+        ReplaceInUrls("/cgi-bin/ntp", "/cgi-bin/none")
         Assert.Equal("時刻の取得に失敗しました。", FetchByHand())
     End Sub
 

@@ -2,7 +2,7 @@
 ' these machines can't reach. GetNictTime reaches it as its HTTP proxy (http_proxy=http://127.0.0.1:PORT).
 ' GET /cgi-bin/ntp (absolute URL or path) answers a page whose fourth line is the seconds since
 ' 1900 (UTC, with milliseconds) by this machine's clock plus an offset; other paths get 404, and a
-' CONNECT (the https URLs) is closed with no answer, so that the caller passes on to the next URL.
+' CONNECT (the https URLs) gets 403, as from a proxy that allows no tunnels.
 ' Start: NictTimeServer.exe PORT [OFFSET_SECONDS]
 Public Class NictTimeServer
 
@@ -47,11 +47,9 @@ Public Class NictTimeServer
         Dim request As String() = Split(reader.ReadLine(), " ")
         Do While reader.ReadLine() <> ""
         Loop
-        If request(0) = "CONNECT" Then Return
-
         Dim target As String = request(1)
-        If Not target.StartsWith("/") Then target = New Uri(target).AbsolutePath
-        Dim status As String = "404 Not Found"
+        If Not target.StartsWith("/") AndAlso request(0) <> "CONNECT" Then target = New Uri(target).AbsolutePath
+        Dim status As String = If(request(0) = "CONNECT", "403 Forbidden", "404 Not Found")
         Dim body As String = ""
         If target = "/cgi-bin/ntp" Then
             Dim seconds As Double = (DateTime.UtcNow - New DateTime(1900, 1, 1)).TotalSeconds + offsetSeconds
