@@ -48,8 +48,12 @@ Public Class NictTimeServer
         Do While reader.ReadLine() <> ""
         Loop
         Dim target As String = request(1)
-        If Not target.StartsWith("/") AndAlso request(0) <> "CONNECT" Then target = New Uri(target).AbsolutePath
-        Dim status As String = If(request(0) = "CONNECT", "403 Forbidden", "404 Not Found")
+        Dim status As String = "404 Not Found"
+        If request(0) = "CONNECT" Then
+            status = "403 Forbidden"
+        ElseIf Not target.StartsWith("/") Then
+            target = New Uri(target).AbsolutePath
+        End If
         Dim body As String = ""
         If target = "/cgi-bin/ntp" Then
             Dim seconds As Double = (DateTime.UtcNow - New DateTime(1900, 1, 1)).TotalSeconds + offsetSeconds
