@@ -43,12 +43,11 @@ Public Class Form1
         If CBShowPC.Checked = True Then
             CBShowPC.Text = "PC時刻を表示する"
             GBPCTime.Visible = True
-            ' These heights must match the form's MaximumSize and MinimumSize.
-            Me.Height = 216
+            Me.Height = Me.MaximumSize.Height
         Else
             CBShowPC.Text = "PC時刻を表示しない"
             GBPCTime.Visible = False
-            Me.Height = 163
+            Me.Height = Me.MinimumSize.Height
 
         End If
 
