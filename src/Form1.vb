@@ -111,7 +111,7 @@ Public Class Form1
                 response = request.GetResponse()
 
                 'status が200（成功）の場合
-                If CStr(response.StatusCode) = 200 Then
+                If response.StatusCode = HttpStatusCode.OK Then
 
                     Dim stm As System.IO.Stream = response.GetResponseStream()
                     Dim sr As New System.IO.StreamReader(stm)
